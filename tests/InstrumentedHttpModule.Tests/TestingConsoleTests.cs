@@ -11,7 +11,12 @@ public class TestingConsoleTests
     /// <summary>Waits until the output so far holds every text, pressing Enter now and then.</summary>
     internal static void WaitFor(Process console, StringBuilder output, params string[] texts)
     {
-        for (int i = 0; i < 100; i++)
+        WaitFor(console, output, 100, texts);
+    }
+
+    internal static void WaitFor(Process console, StringBuilder output, int tenthsOfSeconds, params string[] texts)
+    {
+        for (int i = 0; i < tenthsOfSeconds; i++)
         {
             lock (output)
                 if (Array.TrueForAll(texts, t => output.ToString().Contains(t)))

@@ -26,7 +26,7 @@ http {
     }
 }
 EOF2
-    fastcgi-mono-server4 /applications=/WebApplicationA:"$root/007_WebApplicationA/src" \
+    fastcgi-mono-server4 /applications=/WebApplicationA:"$root/007_WebApplicationA/src",/GlobalWeather:"$root/stubs/GlobalWeather" \
         /socket=tcp:127.0.0.1:9000 > "$run/fastcgi.log" 2>&1 &
     echo $! > "$run/fastcgi.pid"
     nginx -c "$run/nginx.conf"

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports ColorChooserVB
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -20,25 +19,6 @@ Public Class MainFormTests
     Private Function Find(Of T As Control)(ByVal name As String) As T
         Return DirectCast(form.Controls.Find(name, True)(0), T)
     End Function
-
-    Private Shared Sub Raise(ByVal target As Control, ByVal method As String, ByVal args As EventArgs)
-        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {args})
-    End Sub
-
-    ''' <summary>Answers the next modal dialog of type T from inside its own message loop.</summary>
-    Private Shared Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T))
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   For Each open As Form In Application.OpenForms
-                                       If TypeOf open Is T AndAlso Not TypeOf open Is MainForm AndAlso open.Visible Then
-                                           timer.Dispose()
-                                           answer(DirectCast(open, T))
-                                           Return
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-    End Sub
 
     <Fact>
     Public Sub StandardColorDialogPutsThePickedColorOnTheSwatch()

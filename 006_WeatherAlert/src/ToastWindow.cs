@@ -204,12 +204,12 @@ namespace WeatherAlert
 
 		private void StopFade()
 		{
-			// Entering and leaving both switch to fade-out, so hovering does not hold the toast on
-			// screen.
-			Font = new Font("Microsoft Sans Serif", 8.25f);
+			// Hovering holds the toast fully opaque, with the timer stopped and the text underlined.
+			Font = new Font("Microsoft Sans Serif", 8.25f, FontStyle.Underline);
 			Invalidate();
-			StartFadeOut();
-			timerFadeIn.Enabled = true;
+			Opacity = 1;
+			timerFadeIn.Enabled = false;
+			toastWindowState = ToastState.Visible;
 		}
 
 		private void StartFade()
@@ -226,9 +226,11 @@ namespace WeatherAlert
 		{
 			if(ToastClick != null)
 				ToastClick(this, new ToastSelectEventArgs(_toastTargetArgs));
-			// Closing here does not reset _toastUp, so a clicked toast blocks any later ShowToast
-			// call.
 			Close();
+			lock(typeof(ToastWindow))
+			{
+				_toastUp = false;
+			}
 		}
 		#endregion
 

@@ -39,8 +39,7 @@ namespace System.Management.Instrumentation
         public void Fire()
         {
             Type type = GetType();
-            Repository.Register(type.Assembly);
-            string folder = Path.Combine(Repository.Folder(Repository.NamespaceOf(type.Assembly)), "events", Repository.ClassOf(type));
+            string folder = Path.Combine(Repository.Register(type.Assembly), "events", Repository.ClassOf(type));
             Repository.Write(this, Path.Combine(folder, DateTime.UtcNow.Ticks.ToString("D19") + "-" + Guid.NewGuid().ToString("N") + ".xml"));
         }
     }
@@ -79,8 +78,7 @@ namespace System.Management.Instrumentation
                     if (value)
                     {
                         Type type = GetType();
-                        Repository.Register(type.Assembly);
-                        path = Path.Combine(Repository.Folder(Repository.NamespaceOf(type.Assembly)), "instances",
+                        path = Path.Combine(Repository.Register(type.Assembly), "instances",
                             string.Format("{0}.{1}.{2}.{3}.xml", Repository.ClassOf(type), Process.GetCurrentProcess().Id,
                                 AppDomain.CurrentDomain.Id, Guid.NewGuid().ToString("N")));
                         Repository.Write(this, path);

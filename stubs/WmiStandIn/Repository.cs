@@ -55,8 +55,11 @@ namespace System.Management
             return attribute == null ? type.Name : attribute.Name;
         }
 
-        /// <summary>Adds every instance and event class of the assembly to its namespace's schema.</summary>
-        public static void Register(Assembly assembly)
+        /// <summary>
+        /// Adds every instance and event class of the assembly to its namespace's schema; gives the
+        /// namespace's folder.
+        /// </summary>
+        public static string Register(Assembly assembly)
         {
             string folder = Folder(NamespaceOf(assembly));
             Directory.CreateDirectory(folder);
@@ -70,6 +73,7 @@ namespace System.Management
                     .Select(ClassOf);
                 File.WriteAllLines(schema, known.Union(classes).ToArray());
             }
+            return folder;
         }
 
         /// <summary>Writes the object's public properties under its class name, whole or not at all.</summary>

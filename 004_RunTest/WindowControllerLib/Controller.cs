@@ -64,8 +64,8 @@ namespace WindowControllerLib
 			GetClientRect(window, out rect);
 			IntPtr point = (IntPtr)(((rect.Bottom / 2) << 16) | (rect.Right / 2 & 0xFFFF));
 			SetForegroundWindow(GetAncestor(window, GA_ROOT));
-			SendMessage(window, WM_LBUTTONDOWN, (IntPtr)MK_LBUTTON, point);
-			SendMessage(window, WM_LBUTTONUP, IntPtr.Zero, point);
+			PostMessage(window, WM_LBUTTONDOWN, (IntPtr)MK_LBUTTON, point);
+			PostMessage(window, WM_LBUTTONUP, IntPtr.Zero, point);
 		}
 
 		/// <summary>Gives the window the keyboard focus and types the text, key by key.</summary>

@@ -22,6 +22,7 @@ namespace RunTest
         //create process and start it
         using(Process p = Process.Start(@"..\..\..\WinApp\bin\Debug\WinApp.exe"))
         {
+          p.WaitForInputIdle();
           //create controller and bind it to the main window of the started process
           WindowControllerLib.Controller winController = new WindowControllerLib.Controller(p.MainWindowHandle);
 

@@ -5,7 +5,6 @@
 //   instances/CLASS.PID.ID.xml  a published instance, rewritten every second while its process lives
 //   events/CLASS/TICKS-ID.xml   one fired event
 using System;
-using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
@@ -66,12 +65,14 @@ namespace System.Management
             string schema = Path.Combine(folder, "schema");
             lock (typeof(Repository))
             {
-                IEnumerable<string> known = File.Exists(schema) ? File.ReadAllLines(schema) : new string[0];
-                IEnumerable<string> classes = assembly.GetTypes()
+                string[] known = File.Exists(schema) ? File.ReadAllLines(schema) : new string[0];
+                string[] all = known.Union(assembly.GetTypes()
                     .Where(t => typeof(Instance).IsAssignableFrom(t) || typeof(BaseEvent).IsAssignableFrom(t))
                     .Where(t => t != typeof(Instance) && t != typeof(BaseEvent))
-                    .Select(ClassOf);
-                File.WriteAllLines(schema, known.Union(classes).ToArray());
+                    .Select(ClassOf)).ToArray();
+                // Rewritten only when a class is new, not at every Fire and Publish while other processes read it.
+                if (all.Length > known.Length)
+                    File.WriteAllLines(schema, all);
             }
             return folder;
         }

@@ -226,11 +226,11 @@ Public Class MainForm
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        add255Checkbox.Checked = False
+        subtract255CheckBox.Checked = False
         SetLabelColor(colorLabel4)
         rgbValue = New RGB(colorLabel4.BackColor)
         TrackBar1.Value = 0
-        add255Checkbox.Checked = False
-        subtract255CheckBox.Checked = False
     End Sub
 
     Private Sub selectAddSubtractColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles selectAddSubtractColor.Click

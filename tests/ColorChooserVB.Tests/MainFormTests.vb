@@ -96,4 +96,18 @@ Public Class MainFormTests
         Find(Of CheckBox)("subtract255CheckBox").Checked = True
         Assert.Equal(Color.Red.ToArgb, swatch.BackColor.ToArgb)
     End Sub
+
+    <Theory>
+    <InlineData("add255Checkbox")>
+    <InlineData("subtract255CheckBox")>
+    Public Sub PickingANewColorUnchecksWithoutShiftingIt(ByVal box As String)
+        Find(Of CheckBox)(box).Checked = True
+        WhenShown(Of ColorChooser2)(Sub(dialog)
+                                        dialog.Color = Color.Lime
+                                        dialog.AcceptButton.PerformClick()
+                                    End Sub)
+        Find(Of Button)("Button6").PerformClick()
+        Assert.False(Find(Of CheckBox)(box).Checked)
+        Assert.Equal(Color.Lime.ToArgb, Find(Of Label)("colorLabel4").BackColor.ToArgb)
+    End Sub
 End Class

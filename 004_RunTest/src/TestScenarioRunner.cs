@@ -14,6 +14,7 @@ namespace RunTest
     [STAThread]
     static void Main(string[] args)
     {
+      int appId = 0;
       try
       {	
         Console.WriteLine("\nStart test scenario\n");
@@ -22,6 +23,7 @@ namespace RunTest
         //create process and start it
         using(Process p = Process.Start(@"..\..\..\WinApp\bin\Debug\WinApp.exe"))
         {
+          appId = p.Id;
           p.WaitForInputIdle();
           //create controller and bind it to the main window of the started process
           WindowControllerLib.Controller winController = new WindowControllerLib.Controller(p.MainWindowHandle);
@@ -57,13 +59,14 @@ namespace RunTest
 
           //setup needed variables for the MessageBox handling
           WindowControllerLib.Controller msgBoxController = null;
-          // This loop has no time limit, so if the "Error" box never appears the script keeps
-          // polling every 100 ms and never ends.
+          // The "Error" box is looked for every 100 ms, for 10 s at the most.
           bool found = false;
+          int tries = 0;
 
           //loop to find MessageBox with title "Error"
           while(!found)
           {
+            if(++tries > 100) throw new Exception("Message Box \"Error\" not found");
 		    //now we create a controller object and bind it to the top level window "Error"
 		    msgBoxController = new WindowControllerLib.Controller(null, "Error");
 
@@ -119,7 +122,7 @@ namespace RunTest
         int index = listBox1Controller1.ListBoxFindString("Result is purple");
 
        //if index == -1 -> error otherwise success
-        if(index == -1) Console.WriteLine("\nTest scenario result = *FAIL*");
+        if(index == -1) { Console.WriteLine("\nTest scenario result = *FAIL*"); Environment.ExitCode = 1; }
         else          Console.WriteLine("\nTest scenario result = Pass");
 
         //now we will attempt exit the app by sending the menu File-Exit command.
@@ -136,9 +139,12 @@ namespace RunTest
       }
       catch(Exception exc)
       {
-        // Any failure above only prints its message here; if the app was already started, it is
-        // not closed.
+        // Any failure above is printed, ends the run with exit code 1 and closes the app if it
+        // was started.
         Console.WriteLine("Fatal error: " + exc.Message);
+        Environment.ExitCode = 1;
+        if(appId != 0)
+          try { Process.GetProcessById(appId).Kill(); } catch(ArgumentException) { } // already gone
       }
     }
   }

@@ -134,6 +134,7 @@ namespace WeatherAlert
 
 			// Draw text
 			e.Graphics.DrawString(_message, Font, Brushes.Blue, rect, centerFormat);
+			centerFormat.Dispose();
 		}
 		#endregion
 
@@ -156,6 +157,7 @@ namespace WeatherAlert
 			finally
 			{
 				bgBrush?.Dispose();
+				myPath?.Dispose();
 			}
 		}
 		#endregion
@@ -205,7 +207,10 @@ namespace WeatherAlert
 		private void StopFade()
 		{
 			// Hovering holds the toast fully opaque, with the timer stopped and the text underlined.
+			// The font that this replaces is disposed, unless it is the shared default.
+			Font oldFont = Font;
 			Font = new Font("Microsoft Sans Serif", 8.25f, FontStyle.Underline);
+			if (oldFont != DefaultFont) oldFont.Dispose();
 			Invalidate();
 			Opacity = 1;
 			timerFadeIn.Enabled = false;
@@ -214,7 +219,9 @@ namespace WeatherAlert
 
 		private void StartFade()
 		{
+			Font oldFont = Font;
 			Font = new Font("Microsoft Sans Serif", 8.25f);
+			if (oldFont != DefaultFont) oldFont.Dispose();
 			Invalidate();
 			StartFadeOut();
 			timerFadeIn.Enabled = true;

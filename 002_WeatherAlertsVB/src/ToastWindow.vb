@@ -95,7 +95,10 @@ Partial Public Class ToastWindow
     ''' Hovering pins the toast fully opaque, stops the timer and underlines the text.
     ''' </summary>
     Private Sub StopFade()
+        ' The font that this replaces is disposed, unless it is the shared default.
+        Dim oldFont As Font = Me.Font
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Underline)
+        If oldFont IsNot DefaultFont Then oldFont.Dispose()
         Me.Invalidate()
         Me.Opacity = 1
         Me.timerFadeIn.Enabled = False
@@ -120,7 +123,9 @@ Partial Public Class ToastWindow
     ''' Leaving goes straight to fading out and skips the 3000 ms hold.
     ''' </summary>
     Private Sub StartFade()
+        Dim oldFont As Font = Me.Font
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
+        If oldFont IsNot DefaultFont Then oldFont.Dispose()
         Me.Invalidate()
         StartFadeOut()
         Me.timerFadeIn.Enabled = True
@@ -137,6 +142,7 @@ Partial Public Class ToastWindow
             Using lgb As LinearGradientBrush = New LinearGradientBrush(Me.ClientRectangle, Drawing.Color.SteelBlue, Drawing.Color.LightBlue, LinearGradientMode.Vertical)
                 .FillPath(lgb, graphPath)
             End Using
+            graphPath.Dispose()
         End With
     End Sub
 
@@ -146,6 +152,7 @@ Partial Public Class ToastWindow
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
         e.Graphics.DrawString(_message, Me.Font, Brushes.Blue, layoutRectangle, sf)
+        sf.Dispose()
     End Sub
     ''' <summary>
     ''' Does nothing while another toast is up. ToastLauncher may be Nothing, in which case clicks

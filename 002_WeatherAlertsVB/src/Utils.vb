@@ -15,7 +15,7 @@ Public NotInheritable Class Utils
 
         graphPath.AddLine(rect.Left + radius, rect.Top, rect.Right - radius, rect.Top)
         graphPath.AddArc(rect.Right - 2 * radius, rect.Top, radius * 2, radius * 2, 270, 90)
-        graphPath.AddLine(rect.Right, rect.Top + radius, rect.Right, rect.Bottom - 10)
+        graphPath.AddLine(rect.Right, rect.Top + radius, rect.Right, rect.Bottom - radius)
         graphPath.AddArc(rect.Right - radius * 2, rect.Bottom - radius * 2, radius * 2, radius * 2, 0, 90)
         graphPath.AddLine(rect.Right - 2 * radius, rect.Bottom, rect.Left + radius, rect.Bottom)
         graphPath.AddArc(rect.Left, rect.Bottom - 2 * radius, 2 * radius, 2 * radius, 90, 90)

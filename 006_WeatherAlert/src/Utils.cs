@@ -31,10 +31,8 @@ namespace WeatherAlert
 				rect.Right - radius, rect.Top);
 			roundedRect.AddArc(rect.Right - (radius * 2), rect.Top, 
 				radius * 2, radius * 2, 270, 90);
-			// Ends at Bottom - 10 rather than Bottom - radius; the joining segment bridges any gap
-			// to the next arc.
 			roundedRect.AddLine(rect.Right, rect.Top + radius,
-				rect.Right, rect.Bottom - 10);
+				rect.Right, rect.Bottom - radius);
 			roundedRect.AddArc(rect.Right - (radius * 2), 
 				rect.Bottom - (radius * 2), radius * 2, radius * 2, 0, 90);
 			// Starts at Right - radius*2, left of where the arc ends, so the line first runs back

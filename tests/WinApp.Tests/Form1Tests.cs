@@ -96,11 +96,11 @@ public class Form1Tests : IDisposable
 				last = line.Length > 0 ? line : last;
 			Assert.Equal("Finding textBox1, comboBox1, button1, listBox1", last);
 			Assert.StartsWith("Fatal error: ", line);
+			Assert.Equal(1, process.ExitCode);
 		}
-		Process winApp = null;
-		for (int i = 0; i < 50 && winApp == null; i++, System.Threading.Thread.Sleep(100))
-			winApp = Process.GetProcesses().FirstOrDefault(p => File.Exists("/proc/" + p.Id + "/cmdline") && File.ReadAllText("/proc/" + p.Id + "/cmdline").Contains(@"WinApp\bin\Debug\WinApp.exe"));
-		Assert.NotNull(winApp);
-		winApp.Kill();
+		// The failed run closes the WinApp that it started.
+		Func<bool> winAppRuns = () => Process.GetProcesses().Any(p => File.Exists("/proc/" + p.Id + "/cmdline") && File.ReadAllText("/proc/" + p.Id + "/cmdline").Contains(@"WinApp\bin\Debug\WinApp.exe"));
+		for (int i = 0; i < 50 && winAppRuns(); i++) System.Threading.Thread.Sleep(100);
+		Assert.False(winAppRuns());
 	}
 }

@@ -144,8 +144,6 @@ namespace WindowControllerLib
 		[DllImport("user32.dll")]
 		private static extern void keybd_event(byte key, byte scan, uint flags, UIntPtr extraInfo);
 		[DllImport("user32.dll", CharSet = CharSet.Auto)]
-		private static extern IntPtr SendMessage(IntPtr window, uint message, IntPtr wParam, IntPtr lParam);
-		[DllImport("user32.dll", CharSet = CharSet.Auto)]
 		private static extern IntPtr SendMessage(IntPtr window, uint message, IntPtr wParam, string lParam);
 		[DllImport("user32.dll")]
 		private static extern bool PostMessage(IntPtr window, uint message, IntPtr wParam, IntPtr lParam);

@@ -98,38 +98,38 @@ Public Class MainForm
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim componentRGB1 As New RGB(255, 0, 0)
-        Dim componentRGB2 As New RGB(255, 0, 0)
-        Dim componentRGB3 As New RGB(0, 255, 255)
+        Dim rgb1 As New RGB(255, 0, 0)
+        Dim rgb2 As New RGB(255, 0, 0)
+        Dim rgb3 As New RGB(0, 255, 255)
         ' rgb4 is listed as fixed text rather than through ToString, and then compared against
         ' rgb1 and Color.Red.
-        Dim componentRGB4 As RGB = Nothing
-        Dim componentRGB5 As RGB = New RGB(255, 109, 126)
+        Dim rgb4 As RGB = Nothing
+        Dim rgb5 As RGB = New RGB(255, 109, 126)
 
-        Dim componentHSV1 As New HSV(250, 146, 255)
-        Dim componentHSV2 As New HSV(250, 146, 255)
+        Dim hsv1 As New HSV(250, 146, 255)
+        Dim hsv2 As New HSV(250, 146, 255)
 
         ClearInfo()
-        DisplayInfo("rgb1", componentRGB1.ToString)
-        DisplayInfo("rgb2", componentRGB2.ToString)
-        DisplayInfo("rgb3", componentRGB3.ToString)
+        DisplayInfo("rgb1", rgb1.ToString)
+        DisplayInfo("rgb2", rgb2.ToString)
+        DisplayInfo("rgb3", rgb3.ToString)
         DisplayInfo("rgb4", "Nothing")
-        DisplayInfo("rgb5", componentRGB5.ToString)
+        DisplayInfo("rgb5", rgb5.ToString)
 
-        DisplayInfo("hsv1", componentHSV1.ToString)
-        DisplayInfo("hsv2", componentHSV2.ToString)
+        DisplayInfo("hsv1", hsv1.ToString)
+        DisplayInfo("hsv2", hsv2.ToString)
 
-        DisplayInfo("rgb1.Equals(rgb2)", componentRGB1.Equals(componentRGB2))
-        DisplayInfo("rgb1.Equals(rgb3)", componentRGB1.Equals(componentRGB3))
+        DisplayInfo("rgb1.Equals(rgb2)", rgb1.Equals(rgb2))
+        DisplayInfo("rgb1.Equals(rgb3)", rgb1.Equals(rgb3))
 
-        DisplayInfo("rgb1 = rgb2", componentRGB1 = componentRGB2)
-        DisplayInfo("rgb1 = Color.Red", componentRGB1 = Color.Red)
-        DisplayInfo("rgb1 = rgb4", componentRGB1 = componentRGB4)
-        DisplayInfo("rgb4 = Color.Red", componentRGB4 = Color.Red)
+        DisplayInfo("rgb1 = rgb2", rgb1 = rgb2)
+        DisplayInfo("rgb1 = Color.Red", rgb1 = Color.Red)
+        DisplayInfo("rgb1 = rgb4", rgb1 = rgb4)
+        DisplayInfo("rgb4 = Color.Red", rgb4 = Color.Red)
         ' These compare across color models in both operand orders, RGB to HSV and HSV to RGB.
-        DisplayInfo("rgb5 = hsv1", componentRGB5 = componentHSV1)
-        DisplayInfo("hsv1 = hsv2", componentHSV1 = componentHSV2)
-        DisplayInfo("hsv1 = rgb5", componentHSV1 = componentRGB5)
+        DisplayInfo("rgb5 = hsv1", rgb5 = hsv1)
+        DisplayInfo("hsv1 = hsv2", hsv1 = hsv2)
+        DisplayInfo("hsv1 = rgb5", hsv1 = rgb5)
 
 
     End Sub

@@ -194,7 +194,7 @@ Public Class MainForm
 
 #Region "Make a Color Black/White Interface"
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles add255Checkbox.CheckedChanged
+    Private Sub add255Checkbox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles add255Checkbox.CheckedChanged
         Dim value As AddSubtractOption
 
         If add255Checkbox.Checked Then

@@ -59,12 +59,12 @@ Public Class MainForm
     ''' changes the way BackColor would.
     ''' </summary>
     Private Sub TrackBar1_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll
-        Dim j As RGB
+        Dim offsetColor As RGB
 
-        j = New RGB(colorLabelAddSubtract.ForeColor)
-        j += TrackBar1.Value
-        colorLabelAddSubtract.BackColor = j
-        colorStringLabelAddSubtract.Text = j.ToString
+        offsetColor = New RGB(colorLabelAddSubtract.ForeColor)
+        offsetColor += TrackBar1.Value
+        colorLabelAddSubtract.BackColor = offsetColor
+        colorStringLabelAddSubtract.Text = offsetColor.ToString
 
     End Sub
 

@@ -74,16 +74,16 @@ namespace RenreBex.InstrumentedHttpModule
         private static void RefreshCounters()
         {
             // Get and calculate statistics.
-            int maxWorkerThreads, maxIOThreads;
+            int availableWorkerThreads, availableIOThreads;
             // These are the threads currently free in the pool, not the configured maximums.
-            ThreadPool.GetAvailableThreads(out maxWorkerThreads, out maxIOThreads);
+            ThreadPool.GetAvailableThreads(out availableWorkerThreads, out availableIOThreads);
 
             // Update the counters.
             counters.Update(
                 authenticatedUsers.Count,
                 anonymousUsers.Count,      
-                maxWorkerThreads,
-                maxIOThreads
+                availableWorkerThreads,
+                availableIOThreads
                 );
         }
 

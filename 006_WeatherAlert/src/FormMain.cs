@@ -381,7 +381,6 @@ namespace WeatherAlert
 		{
 			if(_isMoving)
 			{
-				Control ctrl = sender as Control;
 				Location = new Point(Location.X + e.X - XOffset, 
 					Location.Y + e.Y - YOffset);
 			}

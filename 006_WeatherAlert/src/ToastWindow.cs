@@ -321,12 +321,12 @@ namespace WeatherAlert
 				// Requests made while a toast is up are dropped, not queued.
 				if(!_toastUp)
 				{
-					ToastWindow _toastForm = new ToastWindow();
-					_toastForm._message = msg;
-					_toastForm._toastTargetArgs = callbackArgs;
+					ToastWindow toastForm = new ToastWindow();
+					toastForm._message = msg;
+					toastForm._toastTargetArgs = callbackArgs;
 					if (ToastLauncher != null)
-						_toastForm.ToastClick += ToastLauncher;
-					_toastForm.Show();
+						toastForm.ToastClick += ToastLauncher;
+					toastForm.Show();
 				}
 			}
 		}

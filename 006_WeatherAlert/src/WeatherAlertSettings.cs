@@ -34,9 +34,7 @@ namespace WeatherAlert
 					// in external entities.
 					XmlReader reader = new XmlTextReader(fs) { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null };
 					XmlSerializer ser = new XmlSerializer(typeof(WeatherAlertSettings));
-					WeatherAlertSettings settings = (WeatherAlertSettings) 
-						ser.Deserialize(reader);
-					return settings;
+					return (WeatherAlertSettings) ser.Deserialize(reader);
 				}
 			}
 			return new WeatherAlertSettings();

@@ -27,8 +27,6 @@ namespace WeatherAlert
 
 		// Fields
 		static bool _toastUp = false;
-
-		// Proerties
 		private ToastState toastWindowState;
 		private string _message;
 

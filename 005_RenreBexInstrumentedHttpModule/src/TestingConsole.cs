@@ -32,7 +32,7 @@ namespace RenreBex.InstrumentedHttpModule {
     private static void DumpEvent(object sender, EventArrivedEventArgs e) {
       // Events arrive on a thread other than the console loop, so their output may interleave with
       // counter listings.
-      ManagementBaseObject managedObject = (ManagementBaseObject)e.NewEvent;
+      ManagementBaseObject managedObject = e.NewEvent;
       DumpManagementObject(managedObject);
     } // DumpEvent
 
